@@ -30,8 +30,8 @@ Public Class Form1
                 .GetFiles(TextBox1.Text, "*.htm", SearchOption.AllDirectories)
             For Each f In fiarray
                 ff = Replace(f, "'", "''")
-                fdir = Microsoft.VisualBasic.Left(ff, InStrRev(ff, "\") - 1)
-                ffff = Mid(ff, InStrRev(ff, "\") + 1)
+                fdir = Microsoft.VisualBasic.Left(ff, InStrRev(ff, IO.Path.DirectorySeparatorChar) - 1)
+                ffff = Mid(ff, InStrRev(ff, IO.Path.DirectorySeparatorChar) + 1)
                 ListBox1.Items.Add(f)
             Next
 
@@ -39,8 +39,8 @@ Public Class Form1
                 .GetFiles(TextBox1.Text, "*.html", SearchOption.AllDirectories)
             For Each f In fiarray
                 ff = Replace(f, "'", "''")
-                fdir = Microsoft.VisualBasic.Left(ff, InStrRev(ff, "\") - 1)
-                ffff = Mid(ff, InStrRev(ff, "\") + 1)
+                fdir = Microsoft.VisualBasic.Left(ff, InStrRev(ff, IO.Path.DirectorySeparatorChar) - 1)
+                ffff = Mid(ff, InStrRev(ff, IO.Path.DirectorySeparatorChar) + 1)
                 ListBox1.Items.Add(f)
             Next
         End If
@@ -51,8 +51,8 @@ Public Class Form1
                  .GetFiles(TextBox1.Text, "*.txt", SearchOption.AllDirectories)
             For Each f In fiarray
                 ff = Replace(f, "'", "''")
-                fdir = Microsoft.VisualBasic.Left(ff, InStrRev(ff, "\") - 1)
-                ffff = Mid(ff, InStrRev(ff, "\") + 1)
+                fdir = Microsoft.VisualBasic.Left(ff, InStrRev(ff, IO.Path.DirectorySeparatorChar) - 1)
+                ffff = Mid(ff, InStrRev(ff, IO.Path.DirectorySeparatorChar) + 1)
                 ListBox1.Items.Add(f)
             Next
         End If
@@ -304,8 +304,8 @@ Public Class Form1
 
         For Each f In fiarray
             ff = Replace(f, "'", "''")
-            fdir = Microsoft.VisualBasic.Left(ff, InStrRev(ff, "\") - 1)
-            ffff = Mid(ff, InStrRev(ff, "\") + 1)
+            fdir = Microsoft.VisualBasic.Left(ff, InStrRev(ff, IO.Path.DirectorySeparatorChar) - 1)
+            ffff = Mid(ff, InStrRev(ff, IO.Path.DirectorySeparatorChar) + 1)
             ListBox1.Items.Add(f)
         Next
 
@@ -314,8 +314,8 @@ Public Class Form1
 
         For Each f In fiarray
             ff = Replace(f, "'", "''")
-            fdir = Microsoft.VisualBasic.Left(ff, InStrRev(ff, "\") - 1)
-            ffff = Mid(ff, InStrRev(ff, "\") + 1)
+            fdir = Microsoft.VisualBasic.Left(ff, InStrRev(ff, IO.Path.DirectorySeparatorChar) - 1)
+            ffff = Mid(ff, InStrRev(ff, IO.Path.DirectorySeparatorChar) + 1)
 
             ListBox1.Items.Add(f)
         Next
