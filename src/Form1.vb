@@ -59,10 +59,10 @@ Public Class Form1
 
         For Each li As Object In ListBox1.Items
             Debug.WriteLine(GetTextFileEncode(CStr(li.ToString)))
-            ' Only SHIFT_JIS and UTF-8 files are rewritten. JIS, EUC, ASCII, UNICODE and
-            ' undetected files are left as they are. Each call to GetTextFileEncode reads the
-            ' whole file again.
-            If GetTextFileEncode(CStr(li.ToString)) = "SHIFT_JIS" Then
+            ' Only SHIFT_JIS, ASCII (read and saved as Shift_JIS, which keeps its bytes) and UTF-8
+            ' files are rewritten. JIS, EUC, UNICODE and undetected files are left as they are.
+            ' Each call to GetTextFileEncode reads the whole file again.
+            If GetTextFileEncode(CStr(li.ToString)) = "SHIFT_JIS" OrElse GetTextFileEncode(CStr(li.ToString)) = "ASCII" Then
 
                 '文字列に置換
                 Dim sr As New System.IO.StreamReader(CStr(li.ToString), System.Text.Encoding.GetEncoding("shift_jis"))
@@ -158,7 +158,7 @@ Public Class Form1
                 Exit For
             End If
         Next
-        ' An empty file skips both loops and comes back as "ASCII", so neither button rewrites it.
+        ' An empty file skips both loops and comes back as "ASCII".
         If bAscii = True Then
             Return "ASCII"
         End If
@@ -324,7 +324,7 @@ Public Class Form1
 
             Debug.WriteLine(GetTextFileEncode(CStr(lb.ToString)))
 
-            If GetTextFileEncode(CStr(lb.ToString)) = "SHIFT_JIS" Then
+            If GetTextFileEncode(CStr(lb.ToString)) = "SHIFT_JIS" OrElse GetTextFileEncode(CStr(lb.ToString)) = "ASCII" Then
                 sr = New StreamReader(CStr(lb.ToString), System.Text.Encoding.GetEncoding("shift_jis")) '読み込み
                 buff = sr.ReadToEnd '全行を読み込み
                 sr.Close()
@@ -360,7 +360,7 @@ Public Class Form1
 
             ' The file has not been written yet, so detection sees the same bytes as before and
             ' picks the same encoding used to read it.
-            If GetTextFileEncode(CStr(lb.ToString)) = "SHIFT_JIS" Then
+            If GetTextFileEncode(CStr(lb.ToString)) = "SHIFT_JIS" OrElse GetTextFileEncode(CStr(lb.ToString)) = "ASCII" Then
                 Dim sw As New System.IO.StreamWriter(CStr(lb.ToString), False, System.Text.Encoding.GetEncoding("shift_jis"))
                 sw.Write(buff)
                 sw.Close()

@@ -44,7 +44,7 @@ Public Class Form1Tests
             Assert.Equal(Utf8Bom.Concat(Encoding.UTF8.GetBytes("日本 さようなら")), File.ReadAllBytes(Path.Combine(dir, "a.htm")))
             Assert.Equal(Sjis.GetBytes("日本 さようなら"), File.ReadAllBytes(Path.Combine(dir, "sub", "b.html")))
             Assert.Equal(Encoding.UTF8.GetBytes("日本 hello"), File.ReadAllBytes(Path.Combine(dir, "sub", "c.txt")))
-            Assert.Equal(Encoding.ASCII.GetBytes("hello"), File.ReadAllBytes(Path.Combine(dir, "d.htm")))
+            Assert.Equal(Sjis.GetBytes("さようなら"), File.ReadAllBytes(Path.Combine(dir, "d.htm")))
 
             form.CheckBox2.Checked = True
             Click(form, form.Button1)
@@ -57,6 +57,7 @@ Public Class Form1Tests
         Dim dir As String = NewFolder()
         File.WriteAllBytes(Path.Combine(dir, "a.htm"), Encoding.UTF8.GetBytes("日本<img src=""a.png""><img src=""b.png"" alt="""">"))
         File.WriteAllBytes(Path.Combine(dir, "sub", "b.html"), Sjis.GetBytes("日本<img src=""c.png"">"))
+        File.WriteAllBytes(Path.Combine(dir, "sub", "c.html"), Encoding.ASCII.GetBytes("<img src=""d.png"">"))
         Using form As New QuickGrep4.Form1()
             form.TextBox1.Text = dir
             Click(form, form.Button2)
@@ -64,6 +65,7 @@ Public Class Form1Tests
         Assert.Equal(Utf8Bom.Concat(Encoding.UTF8.GetBytes("日本<img alt="""" src=""a.png""><img src=""b.png"" alt="""">")),
                      File.ReadAllBytes(Path.Combine(dir, "a.htm")))
         Assert.Equal(Sjis.GetBytes("日本<img alt="""" src=""c.png"">"), File.ReadAllBytes(Path.Combine(dir, "sub", "b.html")))
+        Assert.Equal(Encoding.ASCII.GetBytes("<img alt="""" src=""d.png"">"), File.ReadAllBytes(Path.Combine(dir, "sub", "c.html")))
     End Sub
 
     <Fact>
