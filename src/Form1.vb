@@ -58,26 +58,26 @@ Public Class Form1
         End If
 
         For Each li As Object In ListBox1.Items
-            Debug.WriteLine(GetTextFileEncode(CStr(li.ToString)))
+            Debug.WriteLine(GetTextFileEncode(li.ToString))
             ' Only SHIFT_JIS, ASCII (read and saved as Shift_JIS, which keeps its bytes) and UTF-8
             ' files are rewritten. JIS, EUC, UNICODE and undetected files are left as they are.
             ' Each call to GetTextFileEncode reads the whole file again.
-            If GetTextFileEncode(CStr(li.ToString)) = "SHIFT_JIS" OrElse GetTextFileEncode(CStr(li.ToString)) = "ASCII" Then
+            If GetTextFileEncode(li.ToString) = "SHIFT_JIS" OrElse GetTextFileEncode(li.ToString) = "ASCII" Then
 
                 '文字列に置換
-                Dim sr As New System.IO.StreamReader(CStr(li.ToString), System.Text.Encoding.GetEncoding("shift_jis"))
+                Dim sr As New System.IO.StreamReader(li.ToString, System.Text.Encoding.GetEncoding("shift_jis"))
                 Dim hoge As String = sr.ReadToEnd
                 sr.Close()
                 '検索対象文字列置換後文字列（文字コード指定）
                 hoge = Replace(hoge, TextBox2.Text, TextBox3.Text, , -1, vbTextCompare)
 
-                Dim sw As New System.IO.StreamWriter(CStr(li.ToString), False, System.Text.Encoding.GetEncoding("shift_jis"))
+                Dim sw As New System.IO.StreamWriter(li.ToString, False, System.Text.Encoding.GetEncoding("shift_jis"))
                 sw.Write(hoge)
                 sw.Close()
 
-            ElseIf GetTextFileEncode(CStr(li.ToString)) = "UTF-8" Then
+            ElseIf GetTextFileEncode(li.ToString) = "UTF-8" Then
                 '文字列に置換
-                Dim sr As New System.IO.StreamReader(CStr(li.ToString), System.Text.Encoding.GetEncoding("UTF-8"))
+                Dim sr As New System.IO.StreamReader(li.ToString, System.Text.Encoding.GetEncoding("UTF-8"))
                 Dim hoge As String = sr.ReadToEnd
                 sr.Close()
                 '検索対象文字列置換後文字列（文字コード指定）
@@ -85,7 +85,7 @@ Public Class Form1
 
                 ' GetEncoding("UTF-8") emits a byte order mark, so the saved file starts with EF
                 ' BB BF.
-                Dim sw As New System.IO.StreamWriter(CStr(li.ToString), False, System.Text.Encoding.GetEncoding("UTF-8"))
+                Dim sw As New System.IO.StreamWriter(li.ToString, False, System.Text.Encoding.GetEncoding("UTF-8"))
                 sw.Write(hoge)
                 sw.Close()
             End If
@@ -322,14 +322,14 @@ Public Class Form1
 
         For Each lb As Object In ListBox1.Items
 
-            Debug.WriteLine(GetTextFileEncode(CStr(lb.ToString)))
+            Debug.WriteLine(GetTextFileEncode(lb.ToString))
 
-            If GetTextFileEncode(CStr(lb.ToString)) = "SHIFT_JIS" OrElse GetTextFileEncode(CStr(lb.ToString)) = "ASCII" Then
-                sr = New StreamReader(CStr(lb.ToString), System.Text.Encoding.GetEncoding("shift_jis")) '読み込み
+            If GetTextFileEncode(lb.ToString) = "SHIFT_JIS" OrElse GetTextFileEncode(lb.ToString) = "ASCII" Then
+                sr = New StreamReader(lb.ToString, System.Text.Encoding.GetEncoding("shift_jis")) '読み込み
                 buff = sr.ReadToEnd '全行を読み込み
                 sr.Close()
-            ElseIf GetTextFileEncode(CStr(lb.ToString)) = "UTF-8" Then
-                sr = New StreamReader(CStr(lb.ToString), System.Text.Encoding.GetEncoding("UTF-8"))
+            ElseIf GetTextFileEncode(lb.ToString) = "UTF-8" Then
+                sr = New StreamReader(lb.ToString, System.Text.Encoding.GetEncoding("UTF-8"))
                 buff = sr.ReadToEnd '全行を読み込み
                 sr.Close()
             End If
@@ -360,12 +360,12 @@ Public Class Form1
 
             ' The file has not been written yet, so detection sees the same bytes as before and
             ' picks the same encoding used to read it.
-            If GetTextFileEncode(CStr(lb.ToString)) = "SHIFT_JIS" OrElse GetTextFileEncode(CStr(lb.ToString)) = "ASCII" Then
-                Dim sw As New System.IO.StreamWriter(CStr(lb.ToString), False, System.Text.Encoding.GetEncoding("shift_jis"))
+            If GetTextFileEncode(lb.ToString) = "SHIFT_JIS" OrElse GetTextFileEncode(lb.ToString) = "ASCII" Then
+                Dim sw As New System.IO.StreamWriter(lb.ToString, False, System.Text.Encoding.GetEncoding("shift_jis"))
                 sw.Write(buff)
                 sw.Close()
-            ElseIf GetTextFileEncode(CStr(lb.ToString)) = "UTF-8" Then
-                Dim sw As New System.IO.StreamWriter(CStr(lb.ToString), False, System.Text.Encoding.GetEncoding("UTF-8"))
+            ElseIf GetTextFileEncode(lb.ToString) = "UTF-8" Then
+                Dim sw As New System.IO.StreamWriter(lb.ToString, False, System.Text.Encoding.GetEncoding("UTF-8"))
                 sw.Write(buff)
                 sw.Close()
 
